@@ -105,6 +105,7 @@ Public Class clsWitz
                     Next
                     ' Old files store the language name in German; it is translated back here.
                     Sprachen(i).Name = DeutschÜbersetzen.RückÜbersetzen(Text2(0), Text2(0))
+                    Sprachen(i).WitzKlasse = Me
                 Next
                 sr.Close()
             End If

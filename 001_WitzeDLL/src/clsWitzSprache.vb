@@ -3,7 +3,7 @@ Public Class clsWitzSprache
     Public Witze As New List(Of clsEinWitz)
     Friend WitzKlasse As clsWitz
     ''' <summary>
-    ''' Needs WitzKlasse set, as AddSprache and the version-3 loader do.
+    ''' Needs WitzKlasse set, as AddSprache and both loaders do.
     ''' </summary>
     Public Function AddWitz() As Integer
         Witze.Add(New clsEinWitz("", WitzKlasse.NeuerKey, False))
