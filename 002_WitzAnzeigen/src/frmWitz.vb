@@ -95,8 +95,8 @@ Public Class frmWitz
             Dim I As Int16
             Dim Text As String
 
-            ' Entry 0 of Sprachen is never listed, so combo index i maps to Sprachen(i + 1).
-            For I = 1 To Witze.Sprachen.GetUpperBound(0)
+            ' Every language is listed, so combo index i maps to Sprachen(i).
+            For I = 0 To Witze.Sprachen.Count - 1
                 Text = Übersetzen.Übersetze("Sprlng" & Witze.Sprachen(I).Name)
                 ' Drops the first six characters of each translated entry.
                 If Text.Length >= 6 Then
@@ -118,20 +118,19 @@ Public Class frmWitz
 
 
     Private Sub cmdNächster_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdNächster.Click
-        ' With nothing selected, SelectedIndex is -1, so this becomes 0 and the form closes.
-        Dim Sprache As Byte = cmbSprache.SelectedIndex + 1
+        ' With nothing selected, SelectedIndex is -1 and the form closes.
+        Dim Sprache As Integer = cmbSprache.SelectedIndex
 
-        If Sprache > 0 Then
-            If Witze.Sprachen(Sprache).Witze IsNot Nothing AndAlso Witze.Sprachen(Sprache).Witze.GetUpperBound(0) > 0 Then
-                Dim Witze As String() = Me.Witze.Sprachen(Sprache).Witze
-                If Witze.GetUpperBound(0) = 0 Then
+        If Sprache > -1 Then
+            If Witze.Sprachen(Sprache).Witze IsNot Nothing AndAlso Witze.Sprachen(Sprache).Witze.Count > 0 Then
+                Dim Witze As List(Of WitzeDLL.clsEinWitz) = Me.Witze.Sprachen(Sprache).Witze
+                If Witze.Count = 0 Then
                     Close()
                 Else
                     Dim rnd As New Random
 
-                    ' The upper bound of Next is exclusive. With an upper bound of 5, entries 1 to
-                    ' 4 are drawn.
-                    Me.txtWitz.Text = Witze(rnd.Next(1, Witze.GetUpperBound(0)))
+                    ' The upper bound of Next is exclusive. With 5 jokes, entries 0 to 4 are drawn.
+                    Me.txtWitz.Text = Witze(rnd.Next(0, Witze.Count)).Witz
                     txtWitz.SelectionStart = 0
                     txtWitz.SelectionLength = 0
                 End If
