@@ -27,10 +27,9 @@ Public Class frmSuchen
         lstSuchen.BeginUpdate()
         With frmWitzeditor.Witze
             If Not .Sprachen Is Nothing Then
-                ' Languages and jokes both start at index 1; index 0 is never searched.
-                For z = 1 To .Sprachen.GetUpperBound(0)
+                For z = 0 To .Sprachen.Count - 1
                     If Not .Sprachen(z).Witze Is Nothing Then
-                        For j = 1 To .Sprachen(z).Witze.GetUpperBound(0)
+                        For j = 0 To .Sprachen(z).Witze.Count - 1
                             If Not arrSuchen Is Nothing Then
                                 For Each SuchWort In arrSuchen
                                     ' GetWords never returns an empty word, so there is always a
@@ -38,7 +37,7 @@ Public Class frmSuchen
                                     ' found; otherwise the next word is checked.
                                     If SuchWort.Substring(0, 1) = "-" Then
                                         SuchWort = SuchWort.Substring(1)
-                                        If .Sprachen(z).Witze(j) Is Nothing OrElse .Sprachen(z).Witze(j).IndexOf(SuchWort, StringComparison.CurrentCultureIgnoreCase) = -1 Then
+                                        If .Sprachen(z).Witze(j) Is Nothing OrElse .Sprachen(z).Witze(j).Witz.IndexOf(SuchWort, StringComparison.CurrentCultureIgnoreCase) = -1 Then
                                             Continue For
                                         Else
                                             GoTo NextWitz
@@ -46,17 +45,17 @@ Public Class frmSuchen
                                     End If
                                     ' Every other word must occur in the joke (case-insensitive);
                                     ' a missing joke fails the test.
-                                    If .Sprachen(z).Witze(j) Is Nothing OrElse .Sprachen(z).Witze(j).IndexOf(SuchWort, StringComparison.CurrentCultureIgnoreCase) = -1 Then
+                                    If .Sprachen(z).Witze(j) Is Nothing OrElse .Sprachen(z).Witze(j).Witz.IndexOf(SuchWort, StringComparison.CurrentCultureIgnoreCase) = -1 Then
                                         GoTo NextWitz
                                     End If
                                 Next
                             End If
                             ' Line breaks are flattened so a multi-line joke fits on one list row.
-                            lstSuchen.Items.Add(.Sprachen(z).Witze(j).Replace(Chr(13), "").Replace(Chr(10), " "))
+                            lstSuchen.Items.Add(.Sprachen(z).Witze(j).Witz.Replace(Chr(13), "").Replace(Chr(10), " "))
                             ReDim Preserve SuchErgebniss(SuchErgebniss.GetUpperBound(0) + 1)
-                            ' Language and joke number are joined by Chr(0), e.g. language 2, joke
-                            ' 5 gives "2" & Chr(0) & "5".
-                            SuchErgebniss(SuchErgebniss.GetUpperBound(0)) = z & Chr(0) & j
+                            ' The language's combo index and the joke's track bar value are joined
+                            ' by Chr(0), e.g. Sprachen(2).Witze(4) gives "2" & Chr(0) & "5".
+                            SuchErgebniss(SuchErgebniss.GetUpperBound(0)) = z & Chr(0) & j + 1
                             y += 1
 NextWitz:
                             ' k counts every joke checked, y only the matches.
@@ -117,9 +116,8 @@ NextWitz:
 
     Private Sub lstSuchen_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles lstSuchen.SelectedIndexChanged
         Try
-            ' The combo box is zero-based, so the language number is reduced by 1; the joke number
-            ' is used as the slider value directly.
-            frmWitzeditor.cmbSprache.SelectedIndex = SuchErgebniss(lstSuchen.SelectedIndex + 1).Substring(0, SuchErgebniss(lstSuchen.SelectedIndex + 1).IndexOf(Chr(0))) - 1
+            ' The language is stored as its combo index and the joke as its slider value.
+            frmWitzeditor.cmbSprache.SelectedIndex = SuchErgebniss(lstSuchen.SelectedIndex + 1).Substring(0, SuchErgebniss(lstSuchen.SelectedIndex + 1).IndexOf(Chr(0)))
             frmWitzeditor.trbWitze.Value = SuchErgebniss(lstSuchen.SelectedIndex + 1).Substring(SuchErgebniss(lstSuchen.SelectedIndex + 1).IndexOf(Chr(0)) + 1)
             frmWitzeditor.trbWitze_Scroll(sender, e)
             lstSuchen.Focus()

@@ -131,7 +131,7 @@ Public Class frmWitzeditor
         End Try
         Try
             Witze = New WitzeDLL.clsWitz(Speicherung & "Joke.txt", WitzEditor.Übersetzen.SprachenPfad)
-            For i As Byte = 1 To Witze.Sprachen.GetUpperBound(0)
+            For i As Integer = 0 To Witze.Sprachen.Count - 1
                 Dim sprache As String = WitzEditor.Übersetzen.Übersetze("Sprlng" & Witze.Sprachen(i).Name)
                 ' The first six characters of the translated text are dropped. Shorter texts are
                 ' shown whole.
@@ -140,7 +140,7 @@ Public Class frmWitzeditor
             Next
             ' Setting SelectedIndex raises SelectedIndexChanged, which fills the track bar and
             ' text.
-            If Witze.Sprachen.GetUpperBound(0) > 0 Then
+            If Witze.Sprachen.Count > 0 Then
                 cmbSprache.SelectedIndex = 0
             End If
         Catch Fehler As Exception
@@ -157,10 +157,9 @@ Public Class frmWitzeditor
     Private Sub cmbSprache_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbSprache.SelectedIndexChanged
         If cmbSprache.SelectedIndex > -1 Then
             Try
-                ' Witze.Sprachen is 1-based with slot 0 unused, so combo index 0 maps to
-                ' Witze.Sprachen(1). If Sprachen failed to load, the lookup throws, and the
-                ' language simply gets no special characters.
-                WitzEditor.Sonderzeichen = Sprachen.Sprache(Sprachen.IndexOf(Witze.Sprachen(Me.cmbSprache.SelectedIndex + 1).Name)).Sonderzeichen
+                ' Combo index i maps to Witze.Sprachen(i). If Sprachen failed to load, the
+                ' lookup throws, and the language simply gets no special characters.
+                WitzEditor.Sonderzeichen = Sprachen.Sprache(Sprachen.IndexOf(Witze.Sprachen(Me.cmbSprache.SelectedIndex).Name)).Sonderzeichen
             Catch
                 WitzEditor.Sonderzeichen = Nothing
             End Try
@@ -168,11 +167,11 @@ Public Class frmWitzeditor
             Me.cmdWitzNeu.Enabled = True
 
             Me.trbWitze.Minimum = 1
-            ' Each joke list is also 1-based, so its upper bound is the joke count. With zero
+            ' Track bar value v maps to joke v - 1, so the Maximum is the joke count. With zero
             ' jokes the Maximum becomes 0, and the TrackBar then lowers Minimum to 0 as well. This
             ' is why Minimum is reset to 1 before each use.
-            Me.trbWitze.Maximum = Witze.Sprachen(Me.cmbSprache.SelectedIndex + 1).Witze.GetUpperBound(0)
-            If Witze.Sprachen(Me.cmbSprache.SelectedIndex + 1).Witze.GetUpperBound(0) > 0 Then
+            Me.trbWitze.Maximum = Witze.Sprachen(Me.cmbSprache.SelectedIndex).Witze.Count
+            If Witze.Sprachen(Me.cmbSprache.SelectedIndex).Witze.Count > 0 Then
                 Me.txtWitz.Enabled = True
                 Me.trbWitze.Enabled = True
                 Me.cmdWitzEntfernen.Enabled = True
@@ -208,7 +207,7 @@ Public Class frmWitzeditor
     End Sub
 
     Public Sub trbWitze_Scroll(ByVal sender As Object, ByVal e As System.EventArgs) Handles trbWitze.Scroll
-        Me.txtWitz.Text = Witze.Sprachen(Me.cmbSprache.SelectedIndex + 1).Witze(Me.trbWitze.Value)
+        Me.txtWitz.Text = Witze.Sprachen(Me.cmbSprache.SelectedIndex).Witze(Me.trbWitze.Value - 1).Witz
         If Me.trbWitze.Value = 1 Then
             Me.cmdZurück.Enabled = False
         Else
@@ -245,9 +244,9 @@ Public Class frmWitzeditor
     ''' only written and marked unsaved if the text actually changed.
     ''' </summary>
     Private Sub txtWitz_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtWitz.Validated
-        If Me.Witze.Sprachen(Me.cmbSprache.SelectedIndex + 1).Witze(Me.trbWitze.Value) <> Me.txtWitz.Text Then
+        If Me.Witze.Sprachen(Me.cmbSprache.SelectedIndex).Witze(Me.trbWitze.Value - 1).Witz <> Me.txtWitz.Text Then
             Gespeichert = False
-            Me.Witze.Sprachen(Me.cmbSprache.SelectedIndex + 1).Witze(Me.trbWitze.Value) = Me.txtWitz.Text
+            Me.Witze.Sprachen(Me.cmbSprache.SelectedIndex).Witze(Me.trbWitze.Value - 1).Witz = Me.txtWitz.Text
 
         End If
     End Sub
@@ -261,7 +260,7 @@ Public Class frmWitzeditor
                 WleSprache = WitzEditor.Übersetzen.Übersetze("Sprlng" & Witze.Sprachen(Neu).Name)
                 If WleSprache.Length >= 6 Then WleSprache = WleSprache.Substring(6)
                 ' Items.Add returns the new position, and selecting it loads the language. The
-                ' item must land at Neu - 1 to keep the +1 mapping to Witze.Sprachen.
+                ' item lands at Neu, the index of the new language in Witze.Sprachen.
                 Me.cmbSprache.SelectedIndex = Me.cmbSprache.Items.Add(WleSprache)
                 Gespeichert = False
             Catch ex As Exception
@@ -271,14 +270,14 @@ Public Class frmWitzeditor
     End Sub
 
     Private Sub cmdWitzNeu_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdWitzNeu.Click
-        Me.Witze.Sprachen(Me.cmbSprache.SelectedIndex + 1).AddWitz()
+        Me.Witze.Sprachen(Me.cmbSprache.SelectedIndex).AddWitz()
         Me.txtWitz.Enabled = True
         Me.trbWitze.Enabled = True
         Me.cmdWitzEntfernen.Enabled = True
         Me.cmdVor.Enabled = True
         Me.cmdZurück.Enabled = True
         Me.trbWitze.Minimum = 1
-        Me.trbWitze.Maximum = Me.Witze.Sprachen(Me.cmbSprache.SelectedIndex + 1).Witze.GetUpperBound(0)
+        Me.trbWitze.Maximum = Me.Witze.Sprachen(Me.cmbSprache.SelectedIndex).Witze.Count
 
         ' The new joke is always appended as the last one, so the view jumps to it.
         Me.trbWitze.Value = Me.trbWitze.Maximum
@@ -294,7 +293,7 @@ Public Class frmWitzeditor
 
     Private Sub cmdWitzEntfernen_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdWitzEntfernen.Click
         If MessageBox.Show(WitzEditor.Übersetzen.Übersetze("msgWitzEntfernen"), WitzEditor.Übersetzen.Übersetze("msgWitzEntfernenCaption"), MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.Yes Then
-            Me.Witze.Sprachen(Me.cmbSprache.SelectedIndex + 1).RemoveWitz(Me.trbWitze.Value)
+            Me.Witze.Sprachen(Me.cmbSprache.SelectedIndex).RemoveWitz(Me.trbWitze.Value - 1)
             Gespeichert = False
             ' The Maximum follows the joke count. For example, with 5 jokes and number 5 shown, it
             ' drops to 4 and the view moves to joke 4. At 0 the editor is emptied.
@@ -321,12 +320,12 @@ Public Class frmWitzeditor
             ' The index is kept because RemoveAt changes SelectedIndex. For example, removing the
             ' last of three languages (x = 2) leaves two items, so x steps back to 1.
             Dim x As Int16 = cmbSprache.SelectedIndex
-            Witze.RemoveSprache(x + 1)
+            Witze.RemoveSprache(x)
             Me.cmbSprache.Items.RemoveAt(cmbSprache.SelectedIndex)
             Gespeichert = False
 
-            ' An upper bound of 0 means only the unused slot is left, so no languages remain.
-            If Witze.Sprachen.GetUpperBound(0) > 0 Then
+            ' With no language left, the editor is emptied.
+            If Witze.Sprachen.Count > 0 Then
                 If x > cmbSprache.Items.Count - 1 Then x -= 1
                 Me.cmbSprache.SelectedIndex = x
             Else
