@@ -193,11 +193,12 @@ Public Class WitzEditorTests
         Assert.Contains("Neu", IO.File.ReadAllText("Joke.txt"))
 
         Form = Editor(Joke)
-        Form.cmdWitzNeu.PerformClick()
+        Form.txtWitz.Text = "Neu"
+        Form.cmdVor.Focus()
         Antworte("No")
         Zu(Form)
         Assert.True(Form.IsDisposed)
-        Assert.False(IO.File.Exists("Joke.txt") AndAlso IO.File.ReadAllText("Joke.txt").Contains("Neu"))
+        Assert.DoesNotContain("Neu", IO.File.ReadAllText("Joke.txt"))
     End Sub
 
     <Fact>
