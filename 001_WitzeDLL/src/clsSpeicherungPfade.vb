@@ -55,6 +55,7 @@ Public Class clsSpeicherungPfade
                                     Benutzer.Add(sr.ReadLine)
                                     Ordner.Add(sr.ReadLine)
                                     If Benutzer(Benutzer.Count - 1) = Environment.UserName Then
+                                        Speicherungen = Ordner(Ordner.Count - 1)
                                         SpeicherungenNeu = sr.ReadLine
                                         benutzerfunden = True
                                     Else
@@ -123,7 +124,9 @@ Public Class clsSpeicherungPfade
 
                     Next
                 End Using
-            Catch
+            Catch ex As Exception
+                ' Errors are shown to the user, as in clsWitz.Speichern.
+                MessageBox.Show("Fehler: " & ex.Message)
             End Try
         End If
     End Sub

@@ -26,89 +26,93 @@ Public Class clsWitz
         'Witze laden
         If IO.File.Exists(Filename) Then
             Dim sr As New IO.StreamReader(Filename, True)
-            ' The first character decides the format: a digit means the version-3 layout written
-            ' by Speichern, anything else the old layout. It is consumed here.
-            Dim Zeichen As String = ChrW(sr.Read)
-            If IsNumeric(Zeichen) Then
-                Dim teiler() As String = {":::"}
-                ' Sections start with ":::". Inside a section, NUL separates the name and then
-                ' text/ID pairs, so 5 parts give 2 jokes.
-                Dim Text() As String = sr.ReadToEnd.Split(teiler, StringSplitOptions.RemoveEmptyEntries)
-                Dim teile() As String
-                Dim i As Integer
-                Dim j As Integer
-                Dim erw As Boolean
-                Dim wich As Integer
-                Dim defw As Integer
-                Sprachen.Capacity = Text.Length
-                teiler(0) = ChrW(0)
-                For i = 0 To Text.GetUpperBound(0)
-                    teile = Text(i).Split(teiler, StringSplitOptions.RemoveEmptyEntries)
-                    ' The deleted section holds "x"/ID pairs; IDs that are not numeric are
-                    ' skipped.
-                    If teile(0) = "gelöscht" Then
-                        For j = 1 To teile.GetUpperBound(0) Step 2
-                            If IsNumeric(teile(j + 1)) Then
-                                ReDim Preserve Gelöschte(Gelöschte.GetUpperBound(0) + 1)
-                                Gelöschte(Gelöschte.GetUpperBound(0)) = CLng(teile(j + 1))
-                            End If
-                        Next
-                    Else
-                        Sprachen.Add(New clsWitzSprache)
-                        defw = Sprachen.Count - 1
-                        Sprachen(defw).Witze.Capacity = (teile.Length - 1) \ 2
-                        For j = 1 To teile.Length - 1 Step 2
-                            teile(j) = NormalizeNewline(teile(j))
-                            ' A text may end in ChrW(31) plus a flag character. "E" marks an adult
-                            ' joke, and the marker is cut off. A marker in last position stays in
-                            ' the text.
-                            wich = teile(j).LastIndexOf(ChrW(31))
-                            If wich > -1 AndAlso wich + 1 < teile(j).Length Then
-                                erw = teile(j)(wich + 1) = "E"c
-                                teile(j) = teile(j).Substring(0, wich)
-                            Else
-                                erw = False
-                            End If
-                            Sprachen(defw).Witze.Add(New clsEinWitz(teile(j), CLng(teile(j + 1)), erw))
-                        Next
-                        Sprachen(defw).Name = teile(0)
-                        Sprachen(defw).WitzKlasse = Me
-                    End If
-                Next
-                sr.Close()
-            Else
-                sr.Close()
-                ' Reopened so the first character, already consumed, is read again.
-                sr = New IO.StreamReader(Filename, True)
-                Dim teiler() As String = {":::"}
-                Dim Text() As String = sr.ReadToEnd.Split(teiler, StringSplitOptions.RemoveEmptyEntries)
-                Dim i As Integer
-                Dim j As Integer
-                Zeichen = "2"
-                Dim Text2() As String
-                Sprachen.Capacity = Text.Length
-                ' Version 1 separates by line breaks, version 2 by NUL; the first section decides
-                ' for the whole file.
-                If Text(0).IndexOf(ChrW(0)) = -1 Then
-                    teiler(0) = Environment.NewLine
-                Else
+            Try
+                ' The first character decides the format: a digit means the version-3 layout written
+                ' by Speichern, anything else the old layout. It is consumed here.
+                Dim Zeichen As String = ChrW(sr.Read)
+                If IsNumeric(Zeichen) Then
+                    Dim teiler() As String = {":::"}
+                    ' Sections start with ":::". Inside a section, NUL separates the name and then
+                    ' text/ID pairs, so 5 parts give 2 jokes.
+                    Dim Text() As String = sr.ReadToEnd.Split(teiler, StringSplitOptions.RemoveEmptyEntries)
+                    Dim teile() As String
+                    Dim i As Integer
+                    Dim j As Integer
+                    Dim erw As Boolean
+                    Dim wich As Integer
+                    Dim defw As Integer
+                    Sprachen.Capacity = Text.Length
                     teiler(0) = ChrW(0)
-                End If
-                For i = 0 To Text.GetUpperBound(0)
-                    ' Indexed by i, so this branch expects Sprachen to be empty on entry. Old
-                    ' files have no IDs or adult flags, so each joke gets a fresh key.
-                    Sprachen.Add(New clsWitzSprache)
-                    Text2 = Text(i).Split(teiler, StringSplitOptions.RemoveEmptyEntries)
-                    Sprachen(i).Witze.Capacity = Text2.Length
-                    For j = 1 To Text2.GetUpperBound(0)
-                        Sprachen(i).Witze.Add(New clsEinWitz(NormalizeNewline(Text2(j)), NeuerKey, False))
+                    For i = 0 To Text.GetUpperBound(0)
+                        teile = Text(i).Split(teiler, StringSplitOptions.RemoveEmptyEntries)
+                        ' The deleted section holds "x"/ID pairs; IDs that are not numeric are
+                        ' skipped.
+                        If teile(0) = "gelöscht" Then
+                            For j = 1 To teile.GetUpperBound(0) Step 2
+                                If IsNumeric(teile(j + 1)) Then
+                                    ReDim Preserve Gelöschte(Gelöschte.GetUpperBound(0) + 1)
+                                    Gelöschte(Gelöschte.GetUpperBound(0)) = CLng(teile(j + 1))
+                                End If
+                            Next
+                        Else
+                            Sprachen.Add(New clsWitzSprache)
+                            defw = Sprachen.Count - 1
+                            Sprachen(defw).Witze.Capacity = (teile.Length - 1) \ 2
+                            For j = 1 To teile.Length - 1 Step 2
+                                teile(j) = NormalizeNewline(teile(j))
+                                ' A text may end in ChrW(31) plus a flag character. "E" marks an adult
+                                ' joke, and the marker is cut off. A marker in last position stays in
+                                ' the text.
+                                wich = teile(j).LastIndexOf(ChrW(31))
+                                If wich > -1 AndAlso wich + 1 < teile(j).Length Then
+                                    erw = teile(j)(wich + 1) = "E"c
+                                    teile(j) = teile(j).Substring(0, wich)
+                                Else
+                                    erw = False
+                                End If
+                                Sprachen(defw).Witze.Add(New clsEinWitz(teile(j), CLng(teile(j + 1)), erw))
+                            Next
+                            Sprachen(defw).Name = teile(0)
+                            Sprachen(defw).WitzKlasse = Me
+                        End If
                     Next
-                    ' Old files store the language name in German; it is translated back here.
-                    Sprachen(i).Name = DeutschÜbersetzen.RückÜbersetzen(Text2(0), Text2(0))
-                    Sprachen(i).WitzKlasse = Me
-                Next
+                    sr.Close()
+                Else
+                    sr.Close()
+                    ' Reopened so the first character, already consumed, is read again.
+                    sr = New IO.StreamReader(Filename, True)
+                    Dim teiler() As String = {":::"}
+                    Dim Text() As String = sr.ReadToEnd.Split(teiler, StringSplitOptions.RemoveEmptyEntries)
+                    Dim i As Integer
+                    Dim j As Integer
+                    Zeichen = "2"
+                    Dim Text2() As String
+                    Sprachen.Capacity = Text.Length
+                    ' Version 1 separates by line breaks, version 2 by NUL; the first section decides
+                    ' for the whole file.
+                    If Text(0).IndexOf(ChrW(0)) = -1 Then
+                        teiler(0) = Environment.NewLine
+                    Else
+                        teiler(0) = ChrW(0)
+                    End If
+                    For i = 0 To Text.GetUpperBound(0)
+                        ' Indexed by i, so this branch expects Sprachen to be empty on entry. Old
+                        ' files have no IDs or adult flags, so each joke gets a fresh key.
+                        Sprachen.Add(New clsWitzSprache)
+                        Text2 = Text(i).Split(teiler, StringSplitOptions.RemoveEmptyEntries)
+                        Sprachen(i).Witze.Capacity = Text2.Length
+                        For j = 1 To Text2.GetUpperBound(0)
+                            Sprachen(i).Witze.Add(New clsEinWitz(NormalizeNewline(Text2(j)), NeuerKey, False))
+                        Next
+                        ' Old files store the language name in German; it is translated back here.
+                        Sprachen(i).Name = DeutschÜbersetzen.RückÜbersetzen(Text2(0), Text2(0))
+                        Sprachen(i).WitzKlasse = Me
+                    Next
+                    sr.Close()
+                End If
+            Finally
                 sr.Close()
-            End If
+            End Try
         Else
             Throw New Exception("Witzdatei nicht vorhanden!")
         End If

@@ -108,7 +108,7 @@ Public Class WitzeDLLTests
     End Sub
 
     <Fact>
-    Public Sub SpeicherungPfadeReadsAndWritesVersion3()
+    Public Sub SpeicherungPfadeReadsOldFormatAndVersion3()
         Dim Programm As String = NeuerOrdner()
         Dim Ordner As String = IO.Path.Combine(Programm, "Daten")
         Dim Ini As String = IO.Path.Combine(Programm, "SpeicherOrt.ini")
@@ -121,6 +121,15 @@ Public Class WitzeDLLTests
         Assert.Equal({"3", "a@b.c", "", "Jemand", "/anderswo", Environment.UserName, Ordner & "/"}, IO.File.ReadAllLines(Ini))
 
         Assert.Equal(Programm & "/", New clsSpeicherungPfade(True, Programm, "").Speicherungen)
+
+        ' The old format has no version number and three lines a record; the joke file comes
+        ' along from the record's third line.
+        Dim Alt As String = IO.Path.Combine(Programm, "Alt")
+        IO.Directory.CreateDirectory(Alt)
+        IO.File.WriteAllText(IO.Path.Combine(Alt, "Joke.txt"), "3")
+        IO.File.WriteAllLines(Ini, {"Speicherorte", "Jemand", "/anderswo/", "/alt/", Environment.UserName, Ordner & "/", Alt & "/"})
+        Assert.Equal(Ordner & "/", New clsSpeicherungPfade(False, Programm, IO.Path.Combine(Programm, "Standard")).Speicherungen)
+        Assert.True(IO.File.Exists(IO.Path.Combine(Ordner, "Joke.txt")))
     End Sub
 
     <Fact>
