@@ -11,6 +11,9 @@ Public Class frmWitz
         Try
             Übersetzen = New dllSprache.clsÜbersetzen(Application.StartupPath & "/Sprachen", My.Resources.German)
         Catch ex As Exception
+            ' Without the translator nothing can be shown, so the dialog closes.
+            Close()
+            Exit Sub
         End Try
 
 
@@ -36,7 +39,6 @@ Public Class frmWitz
                             Gefunden = True
                         End If
                     Loop
-                    ini.Close()
                     If Not Gefunden Then
                         Speicherung = Environment.GetFolderPath( _
                         Environment.SpecialFolder.ApplicationData) + _
@@ -48,6 +50,7 @@ Public Class frmWitz
             Environment.SpecialFolder.ApplicationData) + _
             "/Fentelor & Dalravik Engineering/Karteikasten/"
                 End If
+                ini.Close()
             End If
 
         Else
