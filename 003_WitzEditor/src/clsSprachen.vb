@@ -131,11 +131,13 @@ Friend Class clsSprachen
 
                         ii += 1
                     End While
+                    RStrS.Close()
                     ' The list matches only if the file ran out at the same entry count. Any other
                     ' case falls through and writes the file.
                     If Sprache(i).Sonderzeichen.Count = ii Then Continue For
                 End If
 Erstellen:
+                If RStrS IsNot Nothing Then RStrS.Close()
 
                 Try
                     ' Ordner is joined to the file name without a separator, so it must end with
@@ -157,11 +159,13 @@ Erstellen:
                         White.WriteLine(Sprache(i).Sonderzeichen(ii).Control)
                     Next
                 Catch ex As Exception
+                    MessageBox.Show(Übersetzen.Übersetze("Fehler", ex.Message), Übersetzen.Übersetze("msgWitzeditor"), MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Finally
                     If White IsNot Nothing Then White.Close()
                 End Try
             Next
         Catch ex As Exception
+            MessageBox.Show(Übersetzen.Übersetze("Fehler", ex.Message), Übersetzen.Übersetze("msgWitzeditor"), MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 

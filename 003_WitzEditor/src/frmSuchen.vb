@@ -50,6 +50,7 @@ Public Class frmSuchen
                                     End If
                                 Next
                             End If
+                            If .Sprachen(z).Witze(j) Is Nothing Then GoTo NextWitz
                             ' Line breaks are flattened so a multi-line joke fits on one list row.
                             lstSuchen.Items.Add(.Sprachen(z).Witze(j).Witz.Replace(Chr(13), "").Replace(Chr(10), " "))
                             ReDim Preserve SuchErgebniss(SuchErgebniss.GetUpperBound(0) + 1)

@@ -42,6 +42,11 @@ Public Class frmWitzeditor
         Try
             WitzEditor.Übersetzen = New clsÜbersetzen(Application.StartupPath & "/Sprachen", My.Resources.German)
         Catch ex As Exception
+            ' Without the translator nothing can be shown or asked, so the editor closes.
+            MessageBox.Show(ex.Message, "", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Me.Gespeichert = True
+            Me.Close()
+            Exit Sub
         End Try
 
 
@@ -65,9 +70,8 @@ Public Class frmWitzeditor
                             wert = True
                         End If
                     End While
-
-                    liesen.Close()
                 End If
+                liesen.Close()
 
                 ' With no entry for this user, storage falls back to the profile folder.
                 If wert = False Then

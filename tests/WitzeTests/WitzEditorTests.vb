@@ -215,6 +215,15 @@ Public Class WitzEditorTests
         Assert.Equal("Latein", Form.cmbSprache.Text)
         Assert.Equal("Der Hund schläft", Form.txtWitz.Text)
         Assert.Equal("2/2", Form.lblWitzNummer.Text)
+
+        ' A missing joke is never listed, also when no word must be found.
+        frmWitzeditor.Witze.Sprachen(0).Witze.Add(Nothing)
+        For Each Suche As String In {"", "-katze"}
+            Suchen.txtSuchWort.Text = Suche
+            Suchen.cmdSuchen.PerformClick()
+            Assert.True(Suchen.cmdSuchen.Enabled)
+        Next
+        Assert.Equal(3, Suchen.lstSuchen.Items.Count)
     End Sub
 
     <Fact>
@@ -234,6 +243,13 @@ Public Class WitzEditorTests
         Assert.Equal(1, Spanisch.Count)
         Assert.Equal(0, Spanisch.IndexOfShortCut("n"c, eTasten.Alt))
         Assert.Equal(-1, Spanisch.IndexOfShortCut("n"c, eTasten.Strg))
+
+        ' A file that cannot be written is reported, and the others are still written.
+        IO.Directory.CreateDirectory(Ordner & "spanish.spc")
+        Antworte("OK")
+        Sprachen.Speichern()
+        Assert.Empty(Antworten)
+        Assert.Equal("2", IO.File.ReadAllLines(Ordner & "french.spc")(0))
 
         Assert.Equal(7, New clsSprachen(WitzeDLLTests.NeuerOrdner() & "/").Count)
     End Sub
