@@ -19,17 +19,17 @@ Friend Class clsSprachen
         If IndexOf(Name) = -1 Then
             ' The name is looked up by its translation too, so a translated name resolves to an
             ' existing English entry rather than making a duplicate.
-            Dim PrevName As String = Übersetzen.RückÜbersetzen("Sprlng" & Name)
+            Dim EnglishName As String = Übersetzen.RückÜbersetzen("Sprlng" & Name)
             ' Drops the six-character "Sprlng" prefix.
-            If PrevName.Length >= 6 Then PrevName = PrevName.Substring(6)
+            If EnglishName.Length >= 6 Then EnglishName = EnglishName.Substring(6)
 
-            If PrevName <> "" Then
-                If IndexOf(PrevName) = -1 Then
+            If EnglishName <> "" Then
+                If IndexOf(EnglishName) = -1 Then
                     ' The upper bound becomes the old Count, which grows the array by one. After
                     ' that, Count - 1 points at the new slot.
                     ReDim Preserve Sprache(Count)
                     Sprache(Count - 1) = New clsSprache
-                    Sprache(Count - 1).EnglishName = PrevName.ToLower
+                    Sprache(Count - 1).EnglishName = EnglishName.ToLower
 
                     ' The adjectives are built from the display name. For example, a Name of
                     ' "Latin" gives "latine" and "Latines".
@@ -39,7 +39,7 @@ Friend Class clsSprachen
 
                     Return Sprache(Count - 1)
                 Else
-                    Return Sprache(IndexOf(PrevName))
+                    Return Sprache(IndexOf(EnglishName))
                 End If
             Else
                 ReDim Preserve Sprache(Count)
@@ -83,85 +83,85 @@ Friend Class clsSprachen
 
     Public Sub Speichern()
         Try
-            Dim RStrS As IO.StreamReader
-            Dim Old_Version As String
-            Dim White As IO.StreamWriter
+            Dim sr As IO.StreamReader
+            Dim Version As String
+            Dim sw As IO.StreamWriter
             IO.Directory.CreateDirectory(Ordner)
             ' Every saved set is deleted first, and only languages that differ from their shipped
             ' standard file are written again. A language that matches is reloaded from
             ' StandardSprachen on the next start.
-            For Each STR_File As String In IO.Directory.GetFiles(Ordner, "*.spc", IO.SearchOption.TopDirectoryOnly)
+            For Each Datei As String In IO.Directory.GetFiles(Ordner, "*.spc", IO.SearchOption.TopDirectoryOnly)
                 Try
-                    IO.File.Delete(STR_File)
+                    IO.File.Delete(Datei)
                 Catch
                 End Try
-            Next STR_File
+            Next Datei
 
-            White = Nothing
+            sw = Nothing
             Dim i As Int16
 
             For i = 0 To Count - 1
 
                 If IO.File.Exists(Application.StartupPath & "/StandardSprachen/" & Sprache(i).EnglishName & ".spc") Then
-                    RStrS = New IO.StreamReader(Application.StartupPath & "/StandardSprachen/" & Sprache(i).EnglishName & ".spc", System.Text.Encoding.UTF8, True)
+                    sr = New IO.StreamReader(Application.StartupPath & "/StandardSprachen/" & Sprache(i).EnglishName & ".spc", System.Text.Encoding.UTF8, True)
 
-                    Old_Version = RStrS.ReadLine
+                    Version = sr.ReadLine
 
-                    If RStrS.ReadLine <> Sprache(i).aAdjektivE Then GoTo Erstellen
+                    If sr.ReadLine <> Sprache(i).aAdjektivE Then GoTo Erstellen
 
-                    If RStrS.ReadLine <> Sprache(i).aAdjektivEs Then GoTo Erstellen
+                    If sr.ReadLine <> Sprache(i).aAdjektivEs Then GoTo Erstellen
 
-                    If RStrS.ReadLine <> Sprache(i).Icon Then GoTo Erstellen
+                    If sr.ReadLine <> Sprache(i).Icon Then GoTo Erstellen
 
                     Dim ii As Int16 = 0
-                    While RStrS.Peek <> -1
+                    While sr.Peek <> -1
 
                         If ii >= Sprache(i).Sonderzeichen.Count Then GoTo Erstellen
 
-                        If RStrS.ReadLine <> Sprache(i).Sonderzeichen(ii).Sonderzeichen Then GoTo Erstellen
+                        If sr.ReadLine <> Sprache(i).Sonderzeichen(ii).Sonderzeichen Then GoTo Erstellen
 
-                        If RStrS.ReadLine <> Sprache(i).Sonderzeichen(ii).Shortcut Then GoTo Erstellen
+                        If sr.ReadLine <> Sprache(i).Sonderzeichen(ii).Shortcut Then GoTo Erstellen
 
                         ' Format 1 files have no Control line, and their entries count as Strg.
-                        If CInt(Old_Version) >= 2 Then
-                            If RStrS.ReadLine <> Sprache(i).Sonderzeichen(ii).Control Then GoTo Erstellen
+                        If CInt(Version) >= 2 Then
+                            If sr.ReadLine <> Sprache(i).Sonderzeichen(ii).Control Then GoTo Erstellen
                         Else
                             If Sprache(i).Sonderzeichen(ii).Control <> eTasten.Strg Then GoTo Erstellen
                         End If
 
                         ii += 1
                     End While
-                    RStrS.Close()
+                    sr.Close()
                     ' The list matches only if the file ran out at the same entry count. Any other
                     ' case falls through and writes the file.
                     If Sprache(i).Sonderzeichen.Count = ii Then Continue For
                 End If
 Erstellen:
-                If RStrS IsNot Nothing Then RStrS.Close()
+                If sr IsNot Nothing Then sr.Close()
 
                 Try
                     ' Ordner is joined to the file name without a separator, so it must end with
                     ' one.
-                    White = New IO.StreamWriter(Ordner & Sprache(i).EnglishName & ".spc", False, System.Text.Encoding.UTF8)
+                    sw = New IO.StreamWriter(Ordner & Sprache(i).EnglishName & ".spc", False, System.Text.Encoding.UTF8)
 
                     ' Always writes format 2, where every character has three lines: the
                     ' character, the shortcut and the Control key.
-                    White.WriteLine(2)
-                    White.WriteLine(Sprache(i).aAdjektivE)
-                    White.WriteLine(Sprache(i).aAdjektivEs)
-                    White.WriteLine(Sprache(i).Icon)
+                    sw.WriteLine(2)
+                    sw.WriteLine(Sprache(i).aAdjektivE)
+                    sw.WriteLine(Sprache(i).aAdjektivEs)
+                    sw.WriteLine(Sprache(i).Icon)
 
                     Dim ii As Int16
 
                     For ii = 0 To Sprache(i).Sonderzeichen.Count - 1
-                        White.WriteLine(Sprache(i).Sonderzeichen(ii).Sonderzeichen)
-                        White.WriteLine(Sprache(i).Sonderzeichen(ii).Shortcut)
-                        White.WriteLine(Sprache(i).Sonderzeichen(ii).Control)
+                        sw.WriteLine(Sprache(i).Sonderzeichen(ii).Sonderzeichen)
+                        sw.WriteLine(Sprache(i).Sonderzeichen(ii).Shortcut)
+                        sw.WriteLine(Sprache(i).Sonderzeichen(ii).Control)
                     Next
                 Catch ex As Exception
                     MessageBox.Show(Übersetzen.Übersetze("Fehler", ex.Message), Übersetzen.Übersetze("msgWitzeditor"), MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Finally
-                    If White IsNot Nothing Then White.Close()
+                    If sw IsNot Nothing Then sw.Close()
                 End Try
             Next
         Catch ex As Exception
@@ -182,24 +182,24 @@ Erstellen:
         IO.Directory.CreateDirectory(Ordner)
 
         Dim sp As clsSprache
-        Dim str_V As String
+        Dim Version As String
 
         ' User files are read first, so they take precedence over a shipped standard set of the
         ' same name.
-        For Each STR_File As String In IO.Directory.GetFiles(Ordner, "*.spc", IO.SearchOption.TopDirectoryOnly)
+        For Each Datei As String In IO.Directory.GetFiles(Ordner, "*.spc", IO.SearchOption.TopDirectoryOnly)
             Try
                 ' The language is added before its file is read. If reading fails, it stays in the
                 ' list with whatever was read up to that point.
-                sp = AddSprache(IO.Path.GetFileNameWithoutExtension(STR_File))
-                s = New IO.StreamReader(STR_File, System.Text.Encoding.UTF8, True)
-                str_V = s.ReadLine
+                sp = AddSprache(IO.Path.GetFileNameWithoutExtension(Datei))
+                s = New IO.StreamReader(Datei, System.Text.Encoding.UTF8, True)
+                Version = s.ReadLine
                 sp.AdjektivE = s.ReadLine
                 sp.AdjektivEs = s.ReadLine
                 sp.Icon = s.ReadLine
 
                 While s.Peek <> -1
                     ' CInt throws on a non-numeric version line, which ends reading that file.
-                    If (CInt(str_V) >= 2) Then
+                    If (CInt(Version) >= 2) Then
                         ' VB evaluates arguments left to right, so the three ReadLine calls take
                         ' the character, the shortcut and the Control key in file order.
                         sp.Sonderzeichen.Add(s.ReadLine, s.ReadLine, CType(s.ReadLine, eTasten))
@@ -214,18 +214,18 @@ Erstellen:
         Next
 
         If IO.Directory.Exists(Application.StartupPath & "/StandardSprachen/") Then
-            For Each STR_File As String In IO.Directory.GetFiles(Application.StartupPath & "/StandardSprachen/", "*.spc", IO.SearchOption.TopDirectoryOnly)
+            For Each Datei As String In IO.Directory.GetFiles(Application.StartupPath & "/StandardSprachen/", "*.spc", IO.SearchOption.TopDirectoryOnly)
                 Try
-                    If Me.IndexOf(IO.Path.GetFileNameWithoutExtension(STR_File)) = -1 Then
-                        sp = AddSprache(IO.Path.GetFileNameWithoutExtension(STR_File))
-                        s = New IO.StreamReader(STR_File, System.Text.Encoding.UTF8, True)
-                        str_V = s.ReadLine
+                    If Me.IndexOf(IO.Path.GetFileNameWithoutExtension(Datei)) = -1 Then
+                        sp = AddSprache(IO.Path.GetFileNameWithoutExtension(Datei))
+                        s = New IO.StreamReader(Datei, System.Text.Encoding.UTF8, True)
+                        Version = s.ReadLine
                         sp.AdjektivE = s.ReadLine
                         sp.AdjektivEs = s.ReadLine
                         sp.Icon = s.ReadLine
 
                         While s.Peek <> -1
-                            If (CInt(str_V) >= 2) Then
+                            If (CInt(Version) >= 2) Then
                                 sp.Sonderzeichen.Add(s.ReadLine, s.ReadLine, CType(s.ReadLine, eTasten))
                             Else
                                 sp.Sonderzeichen.Add(s.ReadLine, s.ReadLine, eTasten.Strg)
@@ -397,7 +397,7 @@ Friend Class clsSonderzeichen
         Return -1
     End Function
 
-    Public Shadows Function Clone() As clsSonderzeichen
+    Public Function Clone() As clsSonderzeichen
         Dim cSonderzeichen As New clsSonderzeichen
 
         If sSonderzeichen IsNot Nothing Then
