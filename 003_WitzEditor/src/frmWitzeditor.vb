@@ -53,28 +53,28 @@ Public Class frmWitzeditor
         'Pfade ermitteln
         If Not IO.File.Exists("Portable") Then
             If IO.File.Exists(Application.StartupPath & "/SpeicherOrt.ini") Then
-                Dim liesen As New IO.StreamReader(Application.StartupPath & "/SpeicherOrt.ini")
-                Dim Mehr As String = liesen.ReadLine
+                Dim ini As New IO.StreamReader(Application.StartupPath & "/SpeicherOrt.ini")
+                Dim Version As String = ini.ReadLine
                 Dim Zeile As String
-                Dim wert As Boolean
+                Dim Gefunden As Boolean
 
-                If IsNumeric(Mehr) Then
-                    While liesen.Peek <> -1
-                        Zeile = liesen.ReadLine
+                If IsNumeric(Version) Then
+                    While ini.Peek <> -1
+                        Zeile = ini.ReadLine
 
                         ' After a numeric first line, SpeicherOrt.ini holds pairs of lines: a user
                         ' name, then that user's storage path. If a name appears twice, the later
                         ' path wins.
                         If Zeile = Environment.UserName Then
-                            Speicherung = liesen.ReadLine
-                            wert = True
+                            Speicherung = ini.ReadLine
+                            Gefunden = True
                         End If
                     End While
                 End If
-                liesen.Close()
+                ini.Close()
 
                 ' With no entry for this user, storage falls back to the profile folder.
-                If wert = False Then
+                If Gefunden = False Then
                     Speicherung = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "/Fentelor & Dalravik Engineering/Karteikasten/"
                     If Not IO.Directory.Exists(Speicherung) AndAlso Not Speicherung = "" Then
                         IO.Directory.CreateDirectory(Speicherung)
@@ -98,7 +98,7 @@ Public Class frmWitzeditor
             Einst = New IO.StreamReader(Speicherung & "Settings.txt", True)
             ' The first line of Settings.txt must convert to Short, otherwise the fallback is
             ' used. The third line holds the interface language.
-            Dim Mehr As Short = Einst.ReadLine
+            Dim Version As Short = Einst.ReadLine
             Einst.ReadLine()
             WitzEditor.Einstellungen.mdlSprache.ProgrammSprache = Einst.ReadLine
         Catch ex As Exception
@@ -248,24 +248,24 @@ Public Class frmWitzeditor
     ''' only written and marked unsaved if the text actually changed.
     ''' </summary>
     Private Sub txtWitz_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtWitz.Validated
-        If Me.Witze.Sprachen(Me.cmbSprache.SelectedIndex).Witze(Me.trbWitze.Value - 1).Witz <> Me.txtWitz.Text Then
+        If Witze.Sprachen(Me.cmbSprache.SelectedIndex).Witze(Me.trbWitze.Value - 1).Witz <> Me.txtWitz.Text Then
             Gespeichert = False
-            Me.Witze.Sprachen(Me.cmbSprache.SelectedIndex).Witze(Me.trbWitze.Value - 1).Witz = Me.txtWitz.Text
+            Witze.Sprachen(Me.cmbSprache.SelectedIndex).Witze(Me.trbWitze.Value - 1).Witz = Me.txtWitz.Text
 
         End If
     End Sub
 
 
     Private Sub cmdSpracheNeu_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdSpracheNeu.Click
-        Dim WleSprache As String = InputBox(WitzEditor.Übersetzen.Übersetze("msgNeueSpracheEingeben"), WitzEditor.Übersetzen.Übersetze("msgNeueSprache"))
-        If WleSprache.Trim <> "" Then
+        Dim NeueSprache As String = InputBox(WitzEditor.Übersetzen.Übersetze("msgNeueSpracheEingeben"), WitzEditor.Übersetzen.Übersetze("msgNeueSprache"))
+        If NeueSprache.Trim <> "" Then
             Try
-                Dim Neu As Integer = Witze.AddSprache(WleSprache)
-                WleSprache = WitzEditor.Übersetzen.Übersetze("Sprlng" & Witze.Sprachen(Neu).Name)
-                If WleSprache.Length >= 6 Then WleSprache = WleSprache.Substring(6)
+                Dim Neu As Integer = Witze.AddSprache(NeueSprache)
+                NeueSprache = WitzEditor.Übersetzen.Übersetze("Sprlng" & Witze.Sprachen(Neu).Name)
+                If NeueSprache.Length >= 6 Then NeueSprache = NeueSprache.Substring(6)
                 ' Items.Add returns the new position, and selecting it loads the language. The
                 ' item lands at Neu, the index of the new language in Witze.Sprachen.
-                Me.cmbSprache.SelectedIndex = Me.cmbSprache.Items.Add(WleSprache)
+                Me.cmbSprache.SelectedIndex = Me.cmbSprache.Items.Add(NeueSprache)
                 Gespeichert = False
             Catch ex As Exception
                 MessageBox.Show(WitzEditor.Übersetzen.Übersetze("Fehler", ex.Message), WitzEditor.Übersetzen.Übersetze("msgNeueSprache"), MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -274,14 +274,14 @@ Public Class frmWitzeditor
     End Sub
 
     Private Sub cmdWitzNeu_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdWitzNeu.Click
-        Me.Witze.Sprachen(Me.cmbSprache.SelectedIndex).AddWitz()
+        Witze.Sprachen(Me.cmbSprache.SelectedIndex).AddWitz()
         Me.txtWitz.Enabled = True
         Me.trbWitze.Enabled = True
         Me.cmdWitzEntfernen.Enabled = True
         Me.cmdVor.Enabled = True
         Me.cmdZurück.Enabled = True
         Me.trbWitze.Minimum = 1
-        Me.trbWitze.Maximum = Me.Witze.Sprachen(Me.cmbSprache.SelectedIndex).Witze.Count
+        Me.trbWitze.Maximum = Witze.Sprachen(Me.cmbSprache.SelectedIndex).Witze.Count
 
         ' The new joke is always appended as the last one, so the view jumps to it.
         Me.trbWitze.Value = Me.trbWitze.Maximum
@@ -291,13 +291,13 @@ Public Class frmWitzeditor
     End Sub
 
     Private Sub cmdSpeichern_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdSpeichern.Click
-        Me.Witze.Speichern(Me.Speicherung & "Joke.txt", 3)
+        Witze.Speichern(Me.Speicherung & "Joke.txt", 3)
         Gespeichert = True
     End Sub
 
     Private Sub cmdWitzEntfernen_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdWitzEntfernen.Click
         If MessageBox.Show(WitzEditor.Übersetzen.Übersetze("msgWitzEntfernen"), WitzEditor.Übersetzen.Übersetze("msgWitzEntfernenCaption"), MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.Yes Then
-            Me.Witze.Sprachen(Me.cmbSprache.SelectedIndex).RemoveWitz(Me.trbWitze.Value - 1)
+            Witze.Sprachen(Me.cmbSprache.SelectedIndex).RemoveWitz(Me.trbWitze.Value - 1)
             Gespeichert = False
             ' The Maximum follows the joke count. For example, with 5 jokes and number 5 shown, it
             ' drops to 4 and the view moves to joke 4. At 0 the editor is emptied.
