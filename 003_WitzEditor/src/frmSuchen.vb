@@ -3,10 +3,10 @@ Public Class frmSuchen
 
     Private Sub cmdSuchen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSuchen.Click
         Dim j As Long
-        Dim k As Long
+        Dim Durchsucht As Long
         Dim z As Long
 
-        Dim y As Long
+        Dim Gefunden As Long
 
         Dim arrSuchen() As String
 
@@ -57,11 +57,10 @@ Public Class frmSuchen
                             ' The language's combo index and the joke's track bar value are joined
                             ' by Chr(0), e.g. Sprachen(2).Witze(4) gives "2" & Chr(0) & "5".
                             SuchErgebniss(SuchErgebniss.GetUpperBound(0)) = z & Chr(0) & j + 1
-                            y += 1
+                            Gefunden += 1
 NextWitz:
-                            ' k counts every joke checked, y only the matches.
-                            k += 1
-                            lblStatus.Text = Übersetzen.Übersetze("Status", y, k)
+                            Durchsucht += 1
+                            lblStatus.Text = Übersetzen.Übersetze("Status", Gefunden, Durchsucht)
                             ' DoEvents lets the status repaint; the disabled button stops the
                             ' search from being started again meanwhile.
                             Application.DoEvents()
