@@ -39,8 +39,8 @@ Public Class clsWitz
                     Dim i As Integer
                     Dim j As Integer
                     Dim erw As Boolean
-                    Dim wich As Integer
-                    Dim defw As Integer
+                    Dim Markierung As Integer
+                    Dim Neu As Integer
                     Sprachen.Capacity = Text.Length
                     teiler(0) = ChrW(0)
                     For i = 0 To Text.GetUpperBound(0)
@@ -56,27 +56,26 @@ Public Class clsWitz
                             Next
                         Else
                             Sprachen.Add(New clsWitzSprache)
-                            defw = Sprachen.Count - 1
-                            Sprachen(defw).Witze.Capacity = (teile.Length - 1) \ 2
+                            Neu = Sprachen.Count - 1
+                            Sprachen(Neu).Witze.Capacity = (teile.Length - 1) \ 2
                             For j = 1 To teile.Length - 1 Step 2
                                 teile(j) = NormalizeNewline(teile(j))
                                 ' A text may end in ChrW(31) plus a flag character. "E" marks an adult
                                 ' joke, and the marker is cut off. A marker in last position stays in
                                 ' the text.
-                                wich = teile(j).LastIndexOf(ChrW(31))
-                                If wich > -1 AndAlso wich + 1 < teile(j).Length Then
-                                    erw = teile(j)(wich + 1) = "E"c
-                                    teile(j) = teile(j).Substring(0, wich)
+                                Markierung = teile(j).LastIndexOf(ChrW(31))
+                                If Markierung > -1 AndAlso Markierung + 1 < teile(j).Length Then
+                                    erw = teile(j)(Markierung + 1) = "E"c
+                                    teile(j) = teile(j).Substring(0, Markierung)
                                 Else
                                     erw = False
                                 End If
-                                Sprachen(defw).Witze.Add(New clsEinWitz(teile(j), CLng(teile(j + 1)), erw))
+                                Sprachen(Neu).Witze.Add(New clsEinWitz(teile(j), CLng(teile(j + 1)), erw))
                             Next
-                            Sprachen(defw).Name = teile(0)
-                            Sprachen(defw).WitzKlasse = Me
+                            Sprachen(Neu).Name = teile(0)
+                            Sprachen(Neu).WitzKlasse = Me
                         End If
                     Next
-                    sr.Close()
                 Else
                     sr.Close()
                     ' Reopened so the first character, already consumed, is read again.
@@ -85,7 +84,6 @@ Public Class clsWitz
                     Dim Text() As String = sr.ReadToEnd.Split(teiler, StringSplitOptions.RemoveEmptyEntries)
                     Dim i As Integer
                     Dim j As Integer
-                    Zeichen = "2"
                     Dim Text2() As String
                     Sprachen.Capacity = Text.Length
                     ' Version 1 separates by line breaks, version 2 by NUL; the first section decides
@@ -108,7 +106,6 @@ Public Class clsWitz
                         Sprachen(i).Name = DeutschÜbersetzen.RückÜbersetzen(Text2(0), Text2(0))
                         Sprachen(i).WitzKlasse = Me
                     Next
-                    sr.Close()
                 End If
             Finally
                 sr.Close()
